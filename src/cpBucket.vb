@@ -120,9 +120,8 @@ Public Class cpBucket
                     strBucketValue = ""
                     TypeOfMessage = frmCheckTimeSeries.cpTypeOfMessage.cpBucketNoValue
                 Case Else
-                    ' A semicolon found past the first character clears the value. No numeric
-                    ' check is made.
-                    If value.IndexOf(";") > 0 Then
+                    ' A semicolon anywhere clears the value. No numeric check is made.
+                    If value.IndexOf(";") >= 0 Then
                         strBucketValue = ""
                         TypeOfMessage = frmCheckTimeSeries.cpTypeOfMessage.cpBucketValueContainsWrongCharacter
                     Else

@@ -67,8 +67,8 @@ Public Class cpTitleRow
                     strTitleBucketValue = ""
                     TypeOfMessage = frmCheckTimeSeries.cpTypeOfMessage.cpTimeSeriesHasNoValueTitle
                 Case Else
-                    ' A semicolon past the first character rejects the value title.
-                    If strTitleBucketValue.IndexOf(";") > 0 Then
+                    ' A semicolon anywhere rejects the value title.
+                    If strTitleBucketValue.IndexOf(";") >= 0 Then
                         strTitleBucketValue = ""
                         TypeOfMessage = frmCheckTimeSeries.cpTypeOfMessage.cpTimeSeriesHasNoValidValueTitle
                     Else

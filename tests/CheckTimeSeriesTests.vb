@@ -100,4 +100,10 @@ Public Class CheckTimeSeriesTests
         Assert.StartsWith("Blocking Error: The application could not start Excel on this machine", CheckLines(".xlsx", Title))
     End Sub
 
+    <Fact>
+    Public Sub SemicolonAtTheStartOfAValueIsRefused()
+        Dim objTimeSeries As New cpTimeSeries
+        Assert.Equal(frmCheckTimeSeries.cpTypeOfMessage.cpTimeSeriesHasNoValidValueTitle, objTimeSeries.AddTitleRow("Start|#-#|End|#-#|;Value", "|#-#|"))
+        Assert.Equal(frmCheckTimeSeries.cpTypeOfMessage.cpBucketValueContainsWrongCharacter, objTimeSeries.AddBucket("2015/03/01 00:00:00|#-#|2015/03/01 01:00:00|#-#|;5", "|#-#|"))
+    End Sub
 End Class
