@@ -65,46 +65,52 @@ Public Class frmCheckTimeSeries
         Dim dblStartTime As Long
         Dim strPathAndFileName As String
 
+        ' A check runs while acpTimeSeries is set. A click that DoEvents lets through during a read
+        ' is ignored, so it cannot replace or clear the series being read.
+        If acpTimeSeries IsNot Nothing Then Exit Sub
         ' A new series per click, so the order and overlap checks never compare against buckets of
         ' an earlier file.
         acpTimeSeries = New cpTimeSeries
 
-        strPathAndFileName = txtPathAndFileName.Text
-        txtResult.Text = ""
-        ' Lets the cleared result box repaint before a possibly long read.
-        Application.DoEvents()
-
-        If System.IO.File.Exists(strPathAndFileName) Then
-            Select Case True
-                Case strPathAndFileName.EndsWith(".txt") : ReadTextFile()
-                    'Text file 
-                Case strPathAndFileName.EndsWith(".csv") : ReadTextFile()
-                    'Text file 
-                Case strPathAndFileName.EndsWith(".xlsx")
-                    'Excel 2007 or higher document
-                    ReadExcelFile()
-                Case strPathAndFileName.EndsWith(".xls")
-                    'Excel 2003 or lower document
-                    ReadExcelFile()
-                Case Else
-                    ' dblStartTime is passed as 0; SetWarning does not use the number for this
-                    ' message type.
-                    SetWarning(cpLevel.cpWarning, cpTypeOfMessage.cpFileExtention, "This file extention is not allowed.", dblStartTime)
-            End Select
-        Else
-            SetWarning(cpLevel.cpWarning, cpTypeOfMessage.cpFileDoesNotExist, "This file does not exist.", dblStartTime)
-        End If
         Try
-            ' LastBucket can be Nothing when no bucket was read, so these debug lines sit in a
-            ' Try.
-            Debug.Print("Start Last Bucket:" & acpTimeSeries.LastBucket.BucketStartcpDateTime.DateUTC)
-            Debug.Print("End Last Bucket  :" & acpTimeSeries.LastBucket.BucketEndcpDateTime.DateUTC)
-            Debug.Print("Start Last Bucket:" & acpTimeSeries.LastBucket.BucketStartcpDateTime.DateLocal)
-            Debug.Print("End Last Bucket  :" & acpTimeSeries.LastBucket.BucketEndcpDateTime.DateLocal)
-        Catch ex As Exception
-            Debug.Print("Something went wrong")
+            strPathAndFileName = txtPathAndFileName.Text
+            txtResult.Text = ""
+            ' Lets the cleared result box repaint before a possibly long read.
+            Application.DoEvents()
+
+            If System.IO.File.Exists(strPathAndFileName) Then
+                Select Case True
+                    Case strPathAndFileName.EndsWith(".txt") : ReadTextFile()
+                        'Text file 
+                    Case strPathAndFileName.EndsWith(".csv") : ReadTextFile()
+                        'Text file 
+                    Case strPathAndFileName.EndsWith(".xlsx")
+                        'Excel 2007 or higher document
+                        ReadExcelFile()
+                    Case strPathAndFileName.EndsWith(".xls")
+                        'Excel 2003 or lower document
+                        ReadExcelFile()
+                    Case Else
+                        ' dblStartTime is passed as 0; SetWarning does not use the number for this
+                        ' message type.
+                        SetWarning(cpLevel.cpWarning, cpTypeOfMessage.cpFileExtention, "This file extention is not allowed.", dblStartTime)
+                End Select
+            Else
+                SetWarning(cpLevel.cpWarning, cpTypeOfMessage.cpFileDoesNotExist, "This file does not exist.", dblStartTime)
+            End If
+            Try
+                ' LastBucket can be Nothing when no bucket was read, so these debug lines sit in a
+                ' Try.
+                Debug.Print("Start Last Bucket:" & acpTimeSeries.LastBucket.BucketStartcpDateTime.DateUTC)
+                Debug.Print("End Last Bucket  :" & acpTimeSeries.LastBucket.BucketEndcpDateTime.DateUTC)
+                Debug.Print("Start Last Bucket:" & acpTimeSeries.LastBucket.BucketStartcpDateTime.DateLocal)
+                Debug.Print("End Last Bucket  :" & acpTimeSeries.LastBucket.BucketEndcpDateTime.DateLocal)
+            Catch ex As Exception
+                Debug.Print("Something went wrong")
+            End Try
+        Finally
+            acpTimeSeries = Nothing
         End Try
-        acpTimeSeries = Nothing
     End Sub
 
     ''' -----------------------------------------------------------------------------

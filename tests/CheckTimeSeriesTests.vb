@@ -5,11 +5,14 @@
 Public Class CheckTimeSeriesTests
     Private Const Title As String = "Start;End;Value"
 
-    Private Shared Function Check(strPathAndFileName As String) As String
+    Private Shared Function Check(strPathAndFileName As String, Optional blnClickAgainWhileReading As Boolean = False) As String
         Using objForm As New frmCheckTimeSeries
             objForm.Show()
             objForm.Controls("txtPathAndFileName").Text = strPathAndFileName
-            CType(objForm.Controls("cmdCheck"), Button).PerformClick()
+            Dim objCheck As Button = CType(objForm.Controls("cmdCheck"), Button)
+            ' A click posted now waits in the queue until the check's own DoEvents handles it.
+            If blnClickAgainWhileReading Then objForm.BeginInvoke(New MethodInvoker(AddressOf objCheck.PerformClick))
+            objCheck.PerformClick()
             Return objForm.Controls("txtResult").Text
         End Using
     End Function
@@ -38,6 +41,13 @@ Public Class CheckTimeSeriesTests
             Assert.StartsWith("Information: No problems found in the time series.", strResult)
             Assert.Contains("3 buckets were handled.", strResult)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub ClickWhileAFileIsReadIsIgnored()
+        Dim strPathAndFileName As String = IO.Path.Combine(IO.Path.GetTempPath(), "CheckTimeSeriesTestClick.txt")
+        IO.File.WriteAllLines(strPathAndFileName, {Title, "2015/03/01 00:00:00;2015/03/01 01:00:00;5"})
+        Assert.StartsWith("Information: No problems found in the time series.", Check(strPathAndFileName, True))
     End Sub
 
     <Fact>
