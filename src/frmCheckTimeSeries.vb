@@ -205,6 +205,7 @@ Public Class frmCheckTimeSeries
         Dim objWorkbooks As Microsoft.Office.Interop.Excel.Workbooks = Nothing
         Dim objWorksheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing
         Dim objWorksheets As Microsoft.Office.Interop.Excel.Sheets = Nothing
+        Dim objApplication As Microsoft.Office.Interop.Excel.Application = Nothing
         Dim lngNumberOfLine As Long
         Dim intCellCount As Byte
         Dim strLine As String
@@ -212,13 +213,11 @@ Public Class frmCheckTimeSeries
         Dim oldCI As System.Globalization.CultureInfo
         Dim strDelimiter As String
 
+        oldCI = System.Threading.Thread.CurrentThread.CurrentCulture
         Try
-            Dim objApplication As Microsoft.Office.Interop.Excel.Application = Nothing
-
             lngNumberOfLine = 0
 
             SetWarning(cpLevel.cpDebug, cpTypeOfMessage.cpDebug, "Please wait a bit, application tries to start Excel.", lngNumberOfLine)
-            oldCI = System.Threading.Thread.CurrentThread.CurrentCulture
             strFileNameFolder = txtPathAndFileName.Text
             'Start Excel and get application object. 
             objApplication = New Microsoft.Office.Interop.Excel.ApplicationClass
@@ -307,26 +306,27 @@ Public Class frmCheckTimeSeries
                     SetWarning(cpLevel.cpBlockingError, cpTypeOfMessage.cpTimeSeriesHasNoBuckets, "There is no bucket defined in the time series.", lngNumberOfLine)
             End Select
 
-
-            ' close and release objects. 
-            objWorksheet = Nothing
+        Catch ex As Exception
+            SetWarning(cpLevel.cpBlockingError, cpTypeOfMessage.cpExcelCouldNotStart, "The application could not start Excel on this machine", lngNumberOfLine)
+        Finally
+            ' close and release objects, also after a failure.
             ' The workbook is closed before Quit; Excel exits only after the references below are
             ' released too.
-            objWorkbook.Close()
-            objApplication.UserControl = True
-            objApplication.Quit()
+            If objWorkbook IsNot Nothing Then objWorkbook.Close()
+            If objApplication IsNot Nothing Then
+                objApplication.UserControl = True
+                objApplication.Quit()
+            End If
 
             ReleaseComObject(objCellRange)
             ReleaseComObject(objFirstCell)
+            objWorksheet = Nothing
             ReleaseComObject(objWorksheet)
             ReleaseComObject(objWorksheets)
             ReleaseComObject(objWorkbook)
             ReleaseComObject(objWorkbooks)
             ReleaseComObject(objApplication)
             System.Threading.Thread.CurrentThread.CurrentCulture = oldCI
-
-        Catch ex As Exception
-            SetWarning(cpLevel.cpBlockingError, cpTypeOfMessage.cpExcelCouldNotStart, "The application could not start Excel on this machine", lngNumberOfLine)
         End Try
     End Sub
 

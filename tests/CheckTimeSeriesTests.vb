@@ -107,7 +107,12 @@ Public Class CheckTimeSeriesTests
 
     <Fact>
     Public Sub FileThatIsNoWorkbookIsReported()
+        Dim objCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("nl-BE")
         Assert.StartsWith("Blocking Error: The application could not start Excel on this machine", CheckLines(".xlsx", Title))
+        ' The culture that the workbook was read under is put back after the failure too.
+        Assert.Equal("nl-BE", Threading.Thread.CurrentThread.CurrentCulture.Name)
+        Threading.Thread.CurrentThread.CurrentCulture = objCulture
     End Sub
 
     <Fact>
