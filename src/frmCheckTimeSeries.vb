@@ -272,7 +272,9 @@ Public Class frmCheckTimeSeries
                             strLine = strLine & strDelimiter & objCellRange.Text
                         End If
                     End If
+                    ReleaseComObject(objCellRange)
                 Next
+                ReleaseComObject(objRowRange)
                 If strLine = "" Then
                     ' A skipped row is not counted, so bucket numbers follow the rows that were
                     ' handled.
@@ -320,8 +322,8 @@ Public Class frmCheckTimeSeries
 
             ReleaseComObject(objCellRange)
             ReleaseComObject(objFirstCell)
-            objWorksheet = Nothing
             ReleaseComObject(objWorksheet)
+            objWorksheet = Nothing
             ReleaseComObject(objWorksheets)
             ReleaseComObject(objWorkbook)
             ReleaseComObject(objWorkbooks)
