@@ -80,14 +80,14 @@ Public Class frmCheckTimeSeries
 
             If System.IO.File.Exists(strPathAndFileName) Then
                 Select Case True
-                    Case strPathAndFileName.EndsWith(".txt") : ReadTextFile()
+                    Case strPathAndFileName.EndsWith(".txt", StringComparison.OrdinalIgnoreCase) : ReadTextFile()
                         'Text file 
-                    Case strPathAndFileName.EndsWith(".csv") : ReadTextFile()
+                    Case strPathAndFileName.EndsWith(".csv", StringComparison.OrdinalIgnoreCase) : ReadTextFile()
                         'Text file 
-                    Case strPathAndFileName.EndsWith(".xlsx")
+                    Case strPathAndFileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase)
                         'Excel 2007 or higher document
                         ReadExcelFile()
-                    Case strPathAndFileName.EndsWith(".xls")
+                    Case strPathAndFileName.EndsWith(".xls", StringComparison.OrdinalIgnoreCase)
                         'Excel 2003 or lower document
                         ReadExcelFile()
                     Case Else
