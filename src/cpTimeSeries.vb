@@ -47,7 +47,15 @@ Public Class cpTimeSeries
                                     Return frmCheckTimeSeries.cpTypeOfMessage.cpBucketStartDateNotSorted
                                 Else
                                     citmNewBucket.BucketStartcpDateTime.DateUTC = citmNewBucket.BucketStartcpDateTime.DateUTCOneHourLater
-                                    acpBucketList.Add(citmNewBucket)
+                                    If citmNewBucket.BucketStartcpDateTime.DateUTC < LastBucket.BucketEndcpDateTime.DateUTC Then
+                                        Return frmCheckTimeSeries.cpTypeOfMessage.cpBucketStartDateOverlapping
+                                    End If
+                                    ' Setting the end again checks it against the moved start, with its
+                                    ' own later reading.
+                                    citmNewBucket.BucketEnd = citmNewBucket.BucketEnd
+                                    If citmNewBucket.TypeOfMessage = frmCheckTimeSeries.cpTypeOfMessage.cpNoProblemSoFar Then
+                                        acpBucketList.Add(citmNewBucket)
+                                    End If
                                 End If
                             Else
                                 Return frmCheckTimeSeries.cpTypeOfMessage.cpBucketStartDateNotSorted
@@ -59,7 +67,12 @@ Public Class cpTimeSeries
                                         Return frmCheckTimeSeries.cpTypeOfMessage.cpBucketStartDateOverlapping
                                     Else
                                         citmNewBucket.BucketStartcpDateTime.DateUTC = citmNewBucket.BucketStartcpDateTime.DateUTCOneHourLater
-                                        acpBucketList.Add(citmNewBucket)
+                                        ' Setting the end again checks it against the moved start, with its
+                                        ' own later reading.
+                                        citmNewBucket.BucketEnd = citmNewBucket.BucketEnd
+                                        If citmNewBucket.TypeOfMessage = frmCheckTimeSeries.cpTypeOfMessage.cpNoProblemSoFar Then
+                                            acpBucketList.Add(citmNewBucket)
+                                        End If
                                     End If
                                 Else
                                     Return frmCheckTimeSeries.cpTypeOfMessage.cpBucketStartDateOverlapping
