@@ -62,7 +62,7 @@ Public Class frmCheckTimeSeries
     End Enum
 
     Private Sub cmdCheck_Click(ByVal theSender As System.Object, ByVal theEventArguments As System.EventArgs) Handles cmdCheck.Click
-        Dim dblStartTime As Long
+        Dim lngBucketNumber As Long
         Dim strPathAndFileName As String
 
         ' A check runs while acpTimeSeries is set. A click that DoEvents lets through during a read
@@ -91,12 +91,12 @@ Public Class frmCheckTimeSeries
                         'Excel 2003 or lower document
                         ReadExcelFile()
                     Case Else
-                        ' dblStartTime is passed as 0; SetWarning does not use the number for this
-                        ' message type.
-                        SetWarning(cpLevel.cpWarning, cpTypeOfMessage.cpFileExtention, "This file extention is not allowed.", dblStartTime)
+                        ' lngBucketNumber is passed as 0; SetWarning does not use the number for
+                        ' this message type.
+                        SetWarning(cpLevel.cpWarning, cpTypeOfMessage.cpFileExtention, "This file extention is not allowed.", lngBucketNumber)
                 End Select
             Else
-                SetWarning(cpLevel.cpWarning, cpTypeOfMessage.cpFileDoesNotExist, "This file does not exist.", dblStartTime)
+                SetWarning(cpLevel.cpWarning, cpTypeOfMessage.cpFileDoesNotExist, "This file does not exist.", lngBucketNumber)
             End If
             Try
                 ' LastBucket can be Nothing when no bucket was read, so these debug lines sit in a
