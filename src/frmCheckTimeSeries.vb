@@ -200,7 +200,7 @@ Public Class frmCheckTimeSeries
     Private Sub ReadExcelFile()
         Dim objCellRange As Microsoft.Office.Interop.Excel.Range = Nothing
         Dim objRowRange As Microsoft.Office.Interop.Excel.Range = Nothing
-        Dim objFirstCell As Microsoft.Office.Interop.Excel.Range = Nothing
+        Dim objCurrentRegion As Microsoft.Office.Interop.Excel.Range = Nothing
         Dim objWorkbook As Microsoft.Office.Interop.Excel.Workbook = Nothing
         Dim objWorkbooks As Microsoft.Office.Interop.Excel.Workbooks = Nothing
         Dim objWorksheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing
@@ -239,7 +239,7 @@ Public Class frmCheckTimeSeries
             ' column are never read.
             objWorksheet.Range("A1").Select()
             ' Select all cells with values using CurrentRegion function from first cell of first sheet 
-            objFirstCell = objApplication.Selection.CurrentRegion
+            objCurrentRegion = objApplication.Selection.CurrentRegion
 
             Dim returnMessage As cpTypeOfMessage
 
@@ -249,7 +249,7 @@ Public Class frmCheckTimeSeries
             strDelimiter = "|#-#|"
 
             ' Reading each line of the TWF
-            For Each objRowRange In objFirstCell.Rows
+            For Each objRowRange In objCurrentRegion.Rows
                 lngNumberOfLine += 1
                 'Rebuild the line from the different columns.
                 strLine = Nothing
@@ -321,7 +321,7 @@ Public Class frmCheckTimeSeries
             End If
 
             ReleaseComObject(objCellRange)
-            ReleaseComObject(objFirstCell)
+            ReleaseComObject(objCurrentRegion)
             ReleaseComObject(objWorksheet)
             objWorksheet = Nothing
             ReleaseComObject(objWorksheets)
