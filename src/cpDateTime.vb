@@ -129,18 +129,15 @@ Public Class cpDateTime
         ' Weekday with vbMonday is 1 for Monday up to 7 for Sunday, so this returns the Sunday on
         ' or after the date, with the time kept. 25 March 2015, a Wednesday, gives 29 March.
         ' Starting from the 25th yields the month's last Sunday.
-        NextSunday = DateAdd(DateInterval.Day, -Weekday(dtmDate, vbMonday), DateAdd(DateInterval.Day, 7, dtmDate))
-        Return NextSunday
+        Return DateAdd(DateInterval.Day, -Weekday(dtmDate, vbMonday), DateAdd(DateInterval.Day, 7, dtmDate))
     End Function
 
     Function SwitchToSummerTime(lngYear As Long) As DateTime
-        SwitchToSummerTime = NextSunday("25/03/" & lngYear & " 02:00")
-        Return SwitchToSummerTime
+        Return NextSunday("25/03/" & lngYear & " 02:00")
     End Function
 
     Function SwitchToWinterTime(lngYear As Long) As DateTime
-        SwitchToWinterTime = NextSunday("25/10/" & lngYear & " 03:00")
-        Return SwitchToWinterTime
+        Return NextSunday("25/10/" & lngYear & " 03:00")
     End Function
 
 
