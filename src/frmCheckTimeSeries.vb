@@ -209,7 +209,7 @@ Public Class frmCheckTimeSeries
         Dim lngNumberOfLine As Long
         Dim intCellCount As Byte
         Dim strLine As String
-        Dim strFileNameFolder As String
+        Dim strPathAndFileName As String
         Dim oldCI As System.Globalization.CultureInfo
         Dim strDelimiter As String
 
@@ -218,7 +218,7 @@ Public Class frmCheckTimeSeries
             lngNumberOfLine = 0
 
             SetWarning(cpLevel.cpDebug, cpTypeOfMessage.cpDebug, "Please wait a bit, application tries to start Excel.", lngNumberOfLine)
-            strFileNameFolder = txtPathAndFileName.Text
+            strPathAndFileName = txtPathAndFileName.Text
             'Start Excel and get application object. 
             objApplication = New Microsoft.Office.Interop.Excel.ApplicationClass
             ' Excel is shown and left under user control, so the user can see the workbook while
@@ -230,7 +230,7 @@ Public Class frmCheckTimeSeries
             ' once the workbook is closed.
             System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
-            objWorkbook = objWorkbooks.Open(strFileNameFolder)
+            objWorkbook = objWorkbooks.Open(strPathAndFileName)
             objWorksheets = objWorkbook.Sheets
             objWorksheet = objWorksheets.Item(1)
             ' Make sheet visible (if run from another worksheet sheet could be first hidden) 
